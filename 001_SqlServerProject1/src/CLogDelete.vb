@@ -17,17 +17,18 @@ Public Class CLogDelete
             ' several entries.
             cmd.CommandText = "Select * from Deleted"
 
-            Dim rdr As SqlDataReader = cmd.ExecuteReader()
+            Using rdr As SqlDataReader = cmd.ExecuteReader()
 
-            Do While rdr.Read
-                ' Needs at least two columns; a NULL in either throws during conversion, ending
-                ' the trigger.
-                oToLog = "Removed row:" + CStr(rdr(0)) + "|" + CStr(rdr(1))
+                Do While rdr.Read
+                    ' Needs at least two columns; a NULL in either throws during conversion, ending
+                    ' the trigger.
+                    oToLog = "Removed row:" + CStr(rdr(0)) + "|" + CStr(rdr(1))
 
-                Dim Log As New EventLog("Application", Environment.MachineName, "How-To Log From Trigger")
-                Log.Log = "Application"
-                Log.WriteEntry(oToLog)
-            Loop
+                    Dim Log As New EventLog("Application", Environment.MachineName, "How-To Log From Trigger")
+                    Log.Log = "Application"
+                    Log.WriteEntry(oToLog)
+                Loop
+            End Using
 
         End If
 

@@ -16,9 +16,9 @@ namespace Demo3
         [SqlFunc]
         public static SqlString CalcHash(SqlString value)
         {
-            // Non-ASCII characters become '?', so distinct inputs can share a digest, and a SQL
-            // NULL hashes as the text "Null".
-            byte[] buf = System.Text.Encoding.ASCII.GetBytes(value.ToString());
+            if (value.IsNull)
+                return SqlString.Null;
+            byte[] buf = System.Text.Encoding.UTF8.GetBytes(value.ToString());
             MD5 md5 = new MD5CryptoServiceProvider();
 
             byte[] hash = md5.ComputeHash(buf);

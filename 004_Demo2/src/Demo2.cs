@@ -33,6 +33,7 @@ namespace Demo2{
             // Streams every row of demo2, including the row just inserted, back to the caller as a
             // result set.
             sqlP.Send(SqlDataReader1);
+            SqlDataReader1.Dispose();
 
             // default(SqlInt32) is SqlInt32.Null, so the caller always gets a null return code.
             return result;

@@ -53,14 +53,7 @@ namespace System.Data.SqlServer
 
         public object this[int i] => Reader[i];
 
-        // Past the last row the reader closes, so the context connection is free for the next command.
-        public bool Read()
-        {
-            if (Reader.Read())
-                return true;
-            Reader.Dispose();
-            return false;
-        }
+        public bool Read() => Reader.Read();
 
         public void Dispose() => Reader.Dispose();
     }

@@ -14,8 +14,12 @@ public class PartsTests
     }
 
     [Fact]
-    public void CalcHashGivesUppercaseMd5() =>
+    public void CalcHashGivesUppercaseMd5()
+    {
         Assert.Equal("900150983CD24FB0D6963F7D28E17F72", Demo3.CDemo3.CalcHash("abc").Value);
+        Assert.NotEqual(Demo3.CDemo3.CalcHash("é").Value, Demo3.CDemo3.CalcHash("è").Value);
+        Assert.True(Demo3.CDemo3.CalcHash(System.Data.SqlTypes.SqlString.Null).IsNull);
+    }
 
     [Fact]
     public void MyNetSeriesSumsDownToOneAndIsZeroBelow()
