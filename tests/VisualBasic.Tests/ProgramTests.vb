@@ -12,7 +12,7 @@ Public Class ProgramTests
 
     <Fact>
     Public Sub TestAppPrintsTheLotteryAndItsThirdNumber()
-        Assert.Equal("1,2,3,4,5,6" & vbLf & "3" & vbLf, Run("003_TestApp/src/bin/Debug/net48/TestApp.exe"))
+        Assert.Equal("1,2,3,4,5,6" & vbLf & "3" & vbLf, Run("TestApp/bin/Debug/net48/TestApp.exe"))
     End Sub
 
     <Fact>
