@@ -29,8 +29,7 @@ namespace Demo3
             for (int i = 0; i != hash.Length; ++i)
                 sb.Append(hash[i].ToString("X2"));
 
-            var retval = new SqlString(sb.ToString());
-            return retval;
+            return new SqlString(sb.ToString());
         }//End Function CalcHash
 
     }
