@@ -12,7 +12,6 @@ namespace Demo2{
             SqlConnection SqlConnection1 = SqlContext.GetConnection();
             SqlCommand SqlCommand1;
             SqlDataReader SqlDataReader1;
-            SqlInt32 result = default(SqlInt32);
 
             SqlCommand1 = SqlContext.GetCommand();
             SqlCommand1.CommandText = "Insert into demo2 values (@value)";
@@ -35,8 +34,8 @@ namespace Demo2{
             sqlP.Send(SqlDataReader1);
             SqlDataReader1.Dispose();
 
-            // default(SqlInt32) is SqlInt32.Null, so the caller always gets a null return code.
-            return result;
+            // The caller always gets a null return code.
+            return SqlInt32.Null;
 
         }
         #endregion
